@@ -80,8 +80,7 @@ Public Class Form1Tests
     Public Sub Erase_SetsChipToFF()
         File.WriteAllBytes(chip, New Byte(127) {})
         Press("EraseButton")
-        Assert.All(File.ReadAllBytes(chip), Sub(b) Assert.Equal(&HFF, b))
-        Assert.Equal(128, File.ReadAllBytes(chip).Length)
+        Assert.Equal(Enumerable.Repeat(CByte(&HFF), 128), File.ReadAllBytes(chip))
         AssertInOrder("消去完了", "切断完了")
     End Sub
 
