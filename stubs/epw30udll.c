@@ -21,16 +21,6 @@ void _EpwClose(void)
     chip = NULL;
 }
 
-/* 0 when there is no chip in the socket. */
-int _EpwCheck(void)
-{
-    FILE *f = chip ? fopen(chip, "rb") : NULL;
-    if (f == NULL)
-        return 0;
-    fclose(f);
-    return 1;
-}
-
 /* Opens the chip file at adr, or gives NULL when it holds fewer than adr+len bytes. */
 static FILE *open_chip(const char *how, int adr, int len)
 {
@@ -47,6 +37,13 @@ static int close_chip(FILE *f, int ok)
     if (f != NULL && fclose(f) != 0)
         ok = 0;
     return ok;
+}
+
+/* 0 when there is no chip in the socket. */
+int _EpwCheck(void)
+{
+    FILE *f = open_chip("rb", 0, 0);
+    return close_chip(f, f != NULL);
 }
 
 int _EpwRead(int type, int adr, unsigned char *dat, int len, int psize)
