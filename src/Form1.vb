@@ -162,17 +162,17 @@ Public Class Form1
             Do Until j >= 8
 
                 Select Case endian
-                    Case 0
+                    Case MODE_BYTE
                         k = dat(i)
                         str = str + k.ToString("X2") + " "
                         k = dat(i + 1)
                         str = str + k.ToString("X2") + " "
                     ' Little-endian word: bytes 34 12 print as 1234.
-                    Case 1
+                    Case MODE_LITTLE
                         k = (dat(i + 1) * 256) + dat(i)
                         str = str + k.ToString("X4") + " "
                     ' Big-endian word: bytes 12 34 print as 1234.
-                    Case 2
+                    Case MODE_BIG
                         k = (dat(i) * 256) + dat(i + 1)
                         str = str + k.ToString("X4") + " "
                 End Select
