@@ -195,11 +195,11 @@ Public Class Form1
     ''' </summary>
     Private Function GetSelectDevice() As Integer
         'ラジオボタンは選択できるのはいずれか1つなので、単一選択オブジェクト
-        Dim selSpeed As RadioButton =
+        Dim selDevice As RadioButton =
             (From rb As RadioButton In DeviceSelect.Controls.OfType(Of RadioButton)()
              Where rb.Checked).SingleOrDefault()
 
-        Select Case selSpeed.Name
+        Select Case selDevice.Name
             Case "rbMCW"
                 Return &H0
             Case "rbI2C"
