@@ -298,14 +298,13 @@ Public Class Form1
         End If
         Mes("接続成功")
 
-        ' Microwire writes with a psize of 2 and the other chips with 1; the MODE_ constants
-        ' supply these numbers.
+        ' Microwire writes with a psize of 2 and the other chips with 1.
         If device = &H0 Then
             endian = MODE_BIG
             psize = 2
         Else
             endian = MODE_BYTE
-            psize = MODE_LITTLE
+            psize = 1
         End If
 
         ' Test pattern where each byte equals its offset, 00 through FF. CByte cannot overflow
@@ -360,9 +359,9 @@ Public Class Form1
 
         ' As in writing, psize is 2 for Microwire and 1 otherwise.
         If device = &H0 Then
-            psize = MODE_BIG
+            psize = 2
         Else
-            psize = MODE_LITTLE
+            psize = 1
         End If
 
         If _EpwErase([cType](device), 0, DataBuff, cLen(device), psize) = False Then
